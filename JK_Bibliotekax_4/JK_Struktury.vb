@@ -25,8 +25,7 @@ Public Class JK_Struktury
         Public Sub AddNew(nazwa As String, domyslna As String, Optional opis As String = "",
                           Optional typ As Par_Dodatkowy.MyApp_Par_Dodatkowe_Enum_Typ_Elementow = Par_Dodatkowy.MyApp_Par_Dodatkowe_Enum_Typ_Elementow.TextBox,
                           Optional elementy As String() = Nothing)
-            If Exists(Function(parametr) parametr.Nazwa = nazwa) Then Return
-            Add(New Par_Dodatkowy With {.Nazwa = nazwa, .Typ = typ, .Elementy = elementy})
+            If Not Exists(Function(parametr) parametr.Nazwa = nazwa) Then Add(New Par_Dodatkowy With {.Nazwa = nazwa, .Typ = typ, .Elementy = elementy})
             If JK_Rejestry.Rejestr_Odczytaj(nazwa, False).ToString = "" Then JK_Rejestry.Rejestr_Zapisz(nazwa, domyslna, False)
         End Sub
 
