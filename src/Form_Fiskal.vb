@@ -84,7 +84,7 @@ Partial Public Class Form_Fiskal
 
                             Dim zal = twr.Zalaczniki
                             Try
-                                Dim dana() As DataRow = Tabela.Select(" DAB_TwAID = " & twra(0)("TwA_DABID"))
+                                Dim dana() As DataRow = Tabela.Select(" DAB_DABID = " & twra(0)("TwA_DABID"))
                                 If dana.Length > 0 Then
 
 
@@ -228,8 +228,8 @@ Partial Public Class Form_Fiskal
                                         File.Delete(ścieżka & CDNdok.ID & "^" & CDNdokplik.ID & "^" & CDNdokplik.NazwaPliku)
                                     End If
                                     If Czy_Zakladac_Foldery Then
-                                        If Not Directory.Exists(ścieżka & CDNdok.ID & "^" & CDNdokplik.ID & "^" & CDNdokplik.NazwaPliku) Then
-                                            Directory.CreateDirectory(ścieżka & CDNdok.ID & "^" & CDNdokplik.ID & "^" & CDNdokplik.NazwaPliku)
+                                        If Not Directory.Exists(ścieżka) Then
+                                            Directory.CreateDirectory(ścieżka)
                                         End If
                                     End If
                                     Form_Status_Dodaj_Opis_Debug("Zapis pliku na dysk...", False, "", False)
@@ -264,8 +264,8 @@ Partial Public Class Form_Fiskal
                                         File.Delete(ścieżka & CDNdok.ID & "^" & CDNdokplik.ID & "^" & CDNdokplik.NazwaPliku)
                                     End If
                                     If Czy_Zakladac_Foldery Then
-                                        If Not Directory.Exists(ścieżka & CDNdok.ID & "^" & CDNdokplik.ID & "^" & CDNdokplik.NazwaPliku) Then
-                                            Directory.CreateDirectory(ścieżka & CDNdok.ID & "^" & CDNdokplik.ID & "^" & CDNdokplik.NazwaPliku)
+                                        If Not Directory.Exists(ścieżka) Then
+                                            Directory.CreateDirectory(ścieżka)
                                         End If
                                     End If
                                     Form_Status_Dodaj_Opis_Debug("Zapis pliku na dysk...", False, "", False)

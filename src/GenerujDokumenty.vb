@@ -111,18 +111,22 @@ Module GenerujDokumenty
                                         'Ustala kolumny dokumentu
                                         Select Case TMP_Tablica(I).Trim.ToUpper
                                             ' The constants are upper-cased here, so matching
-                                            ' ignores case on both sides.
+                                            ' ignores case on both sides. A known name takes its
+                                            ' value from the next cell.
                                             Case "TrN_DataOpe".Trim.ToUpper
-                                                _Naglowek.DataSprzedazy = TMP_Tablica(I).Trim
+                                                _Naglowek.DataSprzedazy = TMP_Tablica(I + 1).Trim
                                             Case "TrN_FPlId".Trim.ToUpper
                                                 ' Single quotes are doubled so the cell text can be
                                                 ' embedded inside the quoted filter.
-                                                _Naglowek.FormaPlatnosci = JK_OPT_Sesja.CreateObject("CDN.FormyPlatnosci").Item("FPl_Nazwa = '" & TMP_Tablica(I).Trim.Replace("'", "''") & "'")
+                                                _Naglowek.FormaPlatnosci = JK_OPT_Sesja.CreateObject("CDN.FormyPlatnosci").Item("FPl_Nazwa = '" & TMP_Tablica(I + 1).Trim.Replace("'", "''") & "'")
+                                            Case "KnT_Kod".Trim.ToUpper
                                                 ' This replaces the default customer set from the
                                                 ' registry earlier.
-                                                _Naglowek.Podmiot = JK_OPT_Sesja.CreateObject("CDN.Kontrahenci").Item("KnT_Kod = '" & TMP_Tablica(I).Trim.Replace("'", "''") & "'")
-                                                Dim MAGAZYN_ID As CDNHlmn.MagazynClass = JK_OPT_Sesja.CreateObject("CDN.Magazyny").Item("Mag_Symbol = '" & TMP_Tablica(I).Trim.Replace("'", "''") & "'")
+                                                _Naglowek.Podmiot = JK_OPT_Sesja.CreateObject("CDN.Kontrahenci").Item("KnT_Kod = '" & TMP_Tablica(I + 1).Trim.Replace("'", "''") & "'")
+                                            Case "Mag_Symbol".Trim.ToUpper
+                                                Dim MAGAZYN_ID As CDNHlmn.MagazynClass = JK_OPT_Sesja.CreateObject("CDN.Magazyny").Item("Mag_Symbol = '" & TMP_Tablica(I + 1).Trim.Replace("'", "''") & "'")
 
+                                            Case "Kat_KodOgolny".Trim.ToUpper
                                                 Dim _KategoriaKod As CDNHeal.Kategoria = Nothing
 
                                                 ' The general-code lookup is tried first, then the
@@ -130,12 +134,12 @@ Module GenerujDokumenty
                                                 ' lookups throw.
                                                 Try
                                                     Try
-                                                        _KategoriaKod = JK_OPT_Sesja.CreateObject("CDN.Kategorie", " UPPER(Kat_KodOgolny) = '" & TMP_Tablica(I).Trim.Replace("'", "''") & "'")
+                                                        _KategoriaKod = JK_OPT_Sesja.CreateObject("CDN.Kategorie", " UPPER(Kat_KodOgolny) = '" & TMP_Tablica(I + 1).Trim.Replace("'", "''") & "'")
                                                     Catch ex As Exception
-                                                        _KategoriaKod = JK_OPT_Sesja.CreateObject("CDN.Kategorie", " UPPER(Kat_KodSzczegol) = '" & TMP_Tablica(I).Trim.Replace("'", "''") & "'")
+                                                        _KategoriaKod = JK_OPT_Sesja.CreateObject("CDN.Kategorie", " UPPER(Kat_KodSzczegol) = '" & TMP_Tablica(I + 1).Trim.Replace("'", "''") & "'")
                                                     End Try
                                                 Catch ex1 As Exception
-                                                    LOG_Zapisz_do_LOGu("Błąd! Nie znalazłem kategorii : " & TMP_Tablica(I).Trim & vbCrLf & vbCrLf & ex1.Message, "", "Ścieżka do plików LOG")
+                                                    LOG_Zapisz_do_LOGu("Błąd! Nie znalazłem kategorii : " & TMP_Tablica(I + 1).Trim & vbCrLf & vbCrLf & ex1.Message, "", "Ścieżka do plików LOG")
                                                     _Czy_Dodano_Prawidlowo = False
                                                 End Try
 

@@ -59,11 +59,12 @@ Module Pomoc
 
     ''' <summary>
     ''' Sets the program's settings, empties a folder for the year and presses the archive button.
+    ''' The folder is left for the program to make when it makes folders.
     ''' </summary>
     Function Archiwizuj(rok As Integer, kasowac As String, foldery As String) As String
         Dim folder = Path.Combine(Path.GetTempPath(), "jk_dbinarne_" & rok)
         If Directory.Exists(folder) Then Directory.Delete(folder, True)
-        Directory.CreateDirectory(folder)
+        If foldery = "Nie" Then Directory.CreateDirectory(folder)
         JK_Rejestry.Rejestr_Zapisz("Ścieżka do folderu z danymi binarnymi", folder, False)
         JK_Rejestry.Rejestr_Zapisz("Kasować pliki archiwalne OBD <Tak/Nie>", kasowac, False)
         JK_Rejestry.Rejestr_Zapisz("Czy zakładać foldery dla plików", foldery, False)

@@ -46,14 +46,16 @@ Public Class Testy_Archiwum
     End Sub
 
     <Fact>
-    Sub Foldery_dla_plikow_zapisuja_plik_w_swoim_folderze()
+    Sub Zakladanie_folderow_tworzy_brakujacy_folder_dla_plikow()
         Wyczysc(#1/1/2004#, #12/31/2004#)
         Dim dok = Dokument("FA/1/2004", #6/1/2004#)
         Dim archiwalny = Plik(dok, "c.pdf", 1, 1, "c")
+        Dim biezacy = Plik(dok, "d.pdf", 1, 0, "d")
 
         Dim folder = Archiwizuj(2004, "Nie", "Tak")
 
-        Assert.Equal("c", Zawartosc(folder & dok & "^" & archiwalny & "^c.pdf\c.pdf"))
+        Assert.Equal({"c", "d"}, {Zawartosc(folder & dok & "^" & archiwalny & "^c.pdf"), Zawartosc(folder & dok & "^" & biezacy & "^d.pdf")})
+        Assert.Equal("OLD_d.pdf", Wpis(biezacy)("DnP_NazwaPliku"))
     End Sub
 
     <Fact>

@@ -119,10 +119,9 @@ Namespace OP_SEKLib
         End Sub
 
         ''' <summary>
-        ''' Writes the stored bytes to sciezka, or into it under NazwaPliku when it is a folder.
+        ''' Writes the stored bytes to the file sciezka.
         ''' </summary>
         Public Sub SaveTo(sciezka As String)
-            If Directory.Exists(sciezka) Then sciezka = Path.Combine(sciezka, NazwaPliku)
             File.WriteAllBytes(sciezka, Dane)
         End Sub
 
