@@ -210,9 +210,9 @@ Partial Public Class Form_Fiskal
                             ' Already archived and stored: save to disk, and delete stored copies
                             ' only when the option is Tak. Files with WBazie 0 are skipped.
                             If CDNdokplikwsk.WBazie = 1 And CDNdokplikwsk.Archiwalny = 1 Then
-                                Dim CuUdes As CDNBase.ClientCollectionClass = CDNdokplikwsk.PlikiBinarne
+                                Dim plikiBinarne As CDNBase.ClientCollectionClass = CDNdokplikwsk.PlikiBinarne
                                 ' Nothing is written when the entry holds no binary data.
-                                If CuUdes.Count > 0 Then
+                                If plikiBinarne.Count > 0 Then
                                     Form_Status_Dodaj_Opis_Debug("Pobieranie załącznia o ID " & CDNdokplikwsk.ID, False, "", False)
                                     ' Fetched again from the collection by ID, so the changes
                                     ' below go through that collection's item.
