@@ -121,8 +121,7 @@ Partial Public Class Form_Fiskal
 
                                     plik_link.LocalFileName = TnazwaPlik
                                     Form_Status_Dodaj_Opis("Zapisuję plik: " & plik_link.Sciezka, False, "", False, False)
-                                    Dim d As CDNTwrb1.DanaBinarna = New CDNTwrb1.DanaBinarnaClass
-                                    d = bin("DAB_DABID=" & dana(0)("DAB_DABID"))
+                                    Dim d As CDNTwrb1.DanaBinarna = bin("DAB_DABID=" & dana(0)("DAB_DABID"))
 
                                     d.PobierzWartoscEx(plik_link.Sciezka)
                                     Try
@@ -155,7 +154,7 @@ Partial Public Class Form_Fiskal
         Form_Status_Dodaj_Opis("#Snazwa pliku zawiera: DokNagID^DokNagPlikiID^NazwaPliku", False, "", False, False)
         Dim Czy_Kasowac_OBD As Boolean
         ' Any value other than Tak, trimmed and in any case, counts as No.
-        Czy_Kasowac_OBD = CBool(JK_Rejestry.Rejestr_Odczytaj("Kasować pliki archiwalne OBD <Tak/Nie>", False).ToString.Trim.ToUpper = "TAK")
+        Czy_Kasowac_OBD = JK_Rejestry.Rejestr_Odczytaj("Kasować pliki archiwalne OBD <Tak/Nie>", False).ToString.Trim.ToUpper = "TAK"
 
         'jeżeli windows to \ na końcu
         Dim ścieżka As String
@@ -189,7 +188,7 @@ Partial Public Class Form_Fiskal
             Dim Czy_wart As Boolean = False
             Dim Czy_Zakladac_Foldery As Boolean
             ' Same Tak rule as the delete option.
-            Czy_Zakladac_Foldery = CBool(JK_Rejestry.Rejestr_Odczytaj("Czy zakładać foldery dla plików", False).ToString.Trim.ToUpper = "TAK")
+            Czy_Zakladac_Foldery = JK_Rejestry.Rejestr_Odczytaj("Czy zakładać foldery dla plików", False).ToString.Trim.ToUpper = "TAK"
             For ss = 0 To listaDokIDow.Count - 1
                 CDNdok = sesjaDok.CreateObject("CDN.DokNagColl").Item(" DoN_DoNID = " & listaDokIDow(ss))
                 liczone += 1

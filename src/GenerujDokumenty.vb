@@ -27,7 +27,7 @@ Module GenerujDokumenty
         LOG_Zapisz_do_LOGu(Form_Fiskal.TSL_Status.Text, "", "Ścieżka do plików LOG")
 
         'Tworzy zmienna dla nazwy pliku ktory bedzie importowany
-        Dim _Plik_CSV As Object
+        Dim _Plik_CSV As String
         'Lista plikow w podanej lokalizacji
         Dim _Pliki() As String = Directory.GetFiles(JK_LastChar(JK_Rejestry.Rejestr_Odczytaj("Ścieżka do folderu dok sprzedaży", False).ToString(), "\"), "*.csv")
 
@@ -49,13 +49,13 @@ Module GenerujDokumenty
             'Od utyewszelania pracy programu ,,, '' Dzieki temu nei zawiesza sie optima i jest mozliwosc przerwania programu
             My.Application.DoEvents()
             'Ustawia informacje na pasku
-            Form_Fiskal.TSL_Status.Text = "Otwieram plik: " + _Plik_CSV.ToString()
+            Form_Fiskal.TSL_Status.Text = "Otwieram plik: " + _Plik_CSV
             'zapisuje do LOGu
             LOG_Zapisz_do_LOGu(Form_Fiskal.TSL_Status.Text, "", "Ścieżka do plików LOG")
             'Dzieki temu nei zawiesza sie optima i jest mozliwosc przerwania programu
             My.Application.DoEvents()
             'Otwiera strumien
-            Dim objReader As New System.IO.StreamReader(_Plik_CSV.ToString())
+            Dim objReader As New System.IO.StreamReader(_Plik_CSV)
 
             'Wczytuje pierwszy wiersz ktory ustala schemat postepowania
             sLine = objReader.ReadLine()
@@ -146,9 +146,6 @@ Module GenerujDokumenty
                                             ' Unrecognised cells are ignored.
                                             Case Else
                                                 'Nic nei rob
-                                                Dim A As Object = TMP_Tablica(I).Trim.ToUpper()
-                                                Dim A1 As Object = TMP_Tablica(I).Trim()
-                                                Dim A2 As Object = 0
 
                                         End Select
                                     End If
@@ -175,11 +172,11 @@ Module GenerujDokumenty
             'End using(+ dispose) =zamykam stream
             objReader.Close()
             'KPoiuje sie dokument aby mozna go bylo opracowac
-            File.Copy(_Plik_CSV.ToString(), JK_LastChar(JK_Rejestry.Rejestr_Odczytaj("Ścieżka do folderu dok sprzedaży wczytanych", False).ToString(), "\") + Mid(_Plik_CSV.ToString(), InStrRev(_Plik_CSV.ToString(), "\") + 1), True)
+            File.Copy(_Plik_CSV, JK_LastChar(JK_Rejestry.Rejestr_Odczytaj("Ścieżka do folderu dok sprzedaży wczytanych", False).ToString(), "\") + Mid(_Plik_CSV, InStrRev(_Plik_CSV, "\") + 1), True)
             ' The file name is the text after the last backslash, e.g. "C:\in\a.csv" gives
             ' "a.csv". Copy overwrites an archived file with the same name. If the copy throws,
             ' the source is not deleted and the exception ends the whole import.
-            File.Delete(_Plik_CSV.ToString())
+            File.Delete(_Plik_CSV)
         Next
 
         'Przywracam komunikat jaki byl przed uruchomieniem programu
@@ -198,12 +195,10 @@ Module GenerujDokumenty
         Try
 
 
-            Dim _Nazwa As String = "KB;HA"
-
             ' A new application object is created for each run and passed to the login call.
             Dim _Sesja_Optima As New CDNBase.Application
             'Logowanie do optimy
-            If JK_CDN_Logowanie_OPT(_Nazwa, Nothing, _Sesja_Optima, JK_OPT_Login, False, Nothing, False) Then
+            If JK_CDN_Logowanie_OPT("KB;HA", Nothing, _Sesja_Optima, JK_OPT_Login, False, Nothing, False) Then
                 Importuj_FS()
             End If
         Catch ex As Exception

@@ -31,10 +31,6 @@ Namespace CDNTwrb1
         End Sub
     End Class
 
-    Public Class DanaBinarnaClass
-        Inherits DanaBinarna
-    End Class
-
 End Namespace
 
 Namespace CDNHlmn
