@@ -65,10 +65,10 @@ Module GenerujDokumenty
                 'oOnsluguje bledy
                 Try
                     'Dodaje na persja jedna kasą
-                    Dim Kasa1 As CDNHlmn.DokumentyHaMag = JK_OPT_Sesja.CreateObject("CDN.DokumentyHaMag")
+                    Dim _Dokumenty As CDNHlmn.DokumentyHaMag = JK_OPT_Sesja.CreateObject("CDN.DokumentyHaMag")
                     'Obsluga danych wejsciowych
                     Dim _Naglowek As CDNHlmn.DokumentHaMag
-                    _Naglowek = Kasa1.AddNew()
+                    _Naglowek = _Dokumenty.AddNew()
 
                     'Dodaje Naglowek
                     _Naglowek.Rodzaj = 302000
